@@ -390,7 +390,7 @@ Friend Class clsTask
 	''' Example for the answers 8, 8, 6, 7: "12 - 5 = 7    [nicht 8 oder 6]". Only repeats of the
 	''' directly preceding answer are left out. A "!" marks a task that was never solved.
 	''' </summary>
-	Friend ReadOnly Property Report(ByVal vblnUseTab As Boolean) As String
+	Default Friend ReadOnly Property Report(ByVal vblnUseTab As Boolean) As String
 		Get
 			Dim strb As New System.Text.StringBuilder
 			Dim dblDuration_sec As Double

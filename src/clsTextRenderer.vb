@@ -19,6 +19,18 @@ Friend Class clsTextRenderer
     Private mintSpaceTotal As Integer
 
     ''' <summary>
+    ''' Factors other than 1 mean a device whose pixels are finer than the screen's, such as a
+    ''' printer, so the large font is used.
+    ''' </summary>
+    Friend Sub New(ByVal vsngDpiFacX As Single, ByVal vsngDpiFacY As Single)
+
+        msngDpiFacX = vsngDpiFacX
+        msngDpiFacY = vsngDpiFacY
+        mblnUseDpiFact = (vsngDpiFacX <> 1 Or vsngDpiFacY <> 1)
+
+    End Sub
+
+    ''' <summary>
     ''' mfntLarge is only created when mblnUseDpiFact is set, so it is only disposed then.
     ''' </summary>
     Friend Sub Dispose()

@@ -27,6 +27,12 @@ Friend Class clsTextRendererMultiLine
     ''' </summary>
     Private mintMLineChar As Integer
 
+    Friend Sub New(ByVal vsngDpiFacX As Single, ByVal vsngDpiFacY As Single)
+
+        mTextRenderer = New clsTextRenderer(vsngDpiFacX, vsngDpiFacY)
+
+    End Sub
+
     Friend Sub Dispose()
 
         mTextRenderer.Dispose()
