@@ -221,10 +221,11 @@ Friend Class clsTextRenderer
                         vintX As Integer, vintY As Integer, vcolText As System.Drawing.Color)
 
         ' The text is measured first so that Rectangle sizes the box for this string, not the
-        ' previous one.
+        ' previous one. The large font draws on a printer, where Mono clips every box away and
+        ' wraps text a little wider than measured.
         Text = vstrText
         If mblnUseDpiFact Then
-            TextRenderer.DrawText(g, vstrText, mfntLarge, Rectangle(vintX, vintY), vcolText)
+            TextRenderer.DrawText(g, vstrText, mfntLarge, Rectangle(vintX, vintY), vcolText, TextFormatFlags.NoClipping Or TextFormatFlags.SingleLine)
         Else
             TextRenderer.DrawText(g, vstrText, mfntNormal, Rectangle(vintX, vintY), vcolText)
         End If

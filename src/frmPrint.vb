@@ -81,7 +81,9 @@ Friend Class frmPrint
 					ByVal e As System.Windows.Forms.FormClosingEventArgs) _
 					Handles MyBase.FormClosing
 		'
-		If UserIsClosing(Me, e) Then
+		' A close that comes from the dialog result set in cmdOK_Click (Mono reports it as the user's)
+		' goes through and only hides the dialog.
+		If UserIsClosing(Me, e) And Me.DialogResult = DialogResult.None Then
 			' The close is cancelled and the form only hidden, so the instance stays alive for the
 			' next CallShow.
 			cmdOK_Click(Nothing, Nothing)
@@ -94,6 +96,8 @@ Friend Class frmPrint
 				Handles cmdOK.Click
 		'
 		OptionsGet()
+		' Ends ShowDialog, which hiding alone does not under Mono.
+		Me.DialogResult = DialogResult.OK
 		Me.Hide()
 		'
 	End Sub
@@ -225,10 +229,12 @@ Friend Class frmPrint
 								Select Case mylngLineNumber
 								' Checked before Case 1, so with a single matching task that one
 								' line still gets its sum line. Here the current task is counted
-								' in the group.
+								' in the group, unless it starts a new one: then the group before
+								' it, if any, is closed, and the task gets its own sum line below.
 								Case myintMistakeNumberFrom
-									myblnWithSumLine = True
 									myintMistakeNumberTo = mylngLineNumber
+									If myblnSettingsChanged Or myblnTaskListChanged Then myintMistakeNumberTo -= 1
+									myblnWithSumLine = (myintMistakeNumberTo > mylngSummaryLineNumber)
 								Case 1
 									myblnWithSumLine = False
 									myintMistakeNumberTo = 0
@@ -253,6 +259,9 @@ Friend Class frmPrint
 								If myblnTaskListChanged Then
 									mysbReport.Append(mstrCR1)
 									mysbReport.Append(CultStr(mytaskLoad.StartDate, True, True) & mstrCR1)
+								End If
+								If mylngLineNumber = myintMistakeNumberFrom And mylngSummaryLineNumber < mylngLineNumber Then
+									mysbReport.Append(CultStr(1) & " Aufgabe mit " & mysetLoad.ToText & mstrCR1)
 								End If
 							Else
 								If myblnTaskListChanged Then
@@ -389,6 +398,9 @@ Friend Class frmPrint
 		Dim mysngYPix As Single = e.Graphics.DpiY / 100
 		'
 		myrndr = New clsTextRendererMultiLine(mysngXPix, mysngYPix)
+		' Positions below are device units. Mono's printer graphics draws in points, whatever its
+		' PageUnit says, so this maps them onto the page there; TextRenderer on Windows ignores it.
+		e.Graphics.ScaleTransform(72 / e.Graphics.DpiX, 72 / e.Graphics.DpiY)
 		'
 		myrndr.fntText = NewSecureFont("Courier New", 10, FontStyle.Regular, GraphicsUnit.Point, 0)
 		Dim myintBodyWidth As Integer
