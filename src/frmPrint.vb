@@ -81,13 +81,10 @@ Friend Class frmPrint
 					ByVal e As System.Windows.Forms.FormClosingEventArgs) _
 					Handles MyBase.FormClosing
 		'
-		' A close that comes from the dialog result set in cmdOK_Click (Mono reports it as the user's)
-		' goes through and only hides the dialog.
-		If UserIsClosing(Me, e) And Me.DialogResult = DialogResult.None Then
-			' The close is cancelled and the form only hidden, so the instance stays alive for the
-			' next CallShow.
-			cmdOK_Click(Nothing, Nothing)
-			e.Cancel = True
+		If UserIsClosing(Me, e) Then
+			' The close is not cancelled, since Mono would then keep the dialog modal: a closed modal
+			' dialog is only hidden, so the instance stays alive for the next CallShow.
+			OptionsGet()
 		End If
 		'
 	End Sub
@@ -96,9 +93,8 @@ Friend Class frmPrint
 				Handles cmdOK.Click
 		'
 		OptionsGet()
-		' Ends ShowDialog, which hiding alone does not under Mono.
+		' Ends ShowDialog and hides the dialog, which Hide alone does not under Mono.
 		Me.DialogResult = DialogResult.OK
-		Me.Hide()
 		'
 	End Sub
 	'

@@ -73,6 +73,7 @@ Partial Class frmRechentrainer
 		'
 		'picImage1
 		'
+		Me.picImage1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
 		Me.picImage1.Size = New System.Drawing.Size(96, 160)
 		Me.picImage1.Name = "picImage1"
 		Me.picImage1.TabIndex = 3
@@ -124,6 +125,7 @@ Partial Class frmRechentrainer
 		'
 		'picImage2
 		'
+		Me.picImage2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
 		Me.picImage2.Size = New System.Drawing.Size(96, 160)
 		Me.picImage2.Name = "picImage2"
 		Me.picImage2.TabIndex = 5
