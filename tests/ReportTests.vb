@@ -78,24 +78,21 @@ Public Class ReportTests
     Public Sub Print_PutsALongReportOnSeveralPages()
         Dim user As New clsUser("Ole")
         Dim ppc As New PreviewPrintController
+        Dim actPrint As Action(Of frmPrint) = Sub(frm)
+                                                  frm.cmdReportDetailed.PerformClick()
+                                                  frm.pdoc.PrintController = ppc
+                                                  frm.cmdPrint.PerformClick()
+                                              End Sub
         user.SaveTask(MakeTask(0, {1, 1}, 2, Now, "2"), Settings(2))
         user.Flush()
-        InReportDialog(user, Sub(frm)
-                                 frm.cmdReportDetailed.PerformClick()
-                                 frm.pdoc.PrintController = ppc
-                                 frm.cmdPrint.PerformClick()
-                             End Sub)
+        InReportDialog(user, actPrint)
         Assert.Single(ppc.GetPreviewPageInfo())
 
         For intN As Integer = 1 To 150
             user.SaveTask(MakeTask(0, {1, intN}, intN + 1, Now, CStr(intN)))
         Next
         user.Flush()
-        InReportDialog(user, Sub(frm)
-                                 frm.cmdReportDetailed.PerformClick()
-                                 frm.pdoc.PrintController = ppc
-                                 frm.cmdPrint.PerformClick()
-                             End Sub)
+        InReportDialog(user, actPrint)
         Assert.InRange(ppc.GetPreviewPageInfo().Length, 2, 4)
         user.Dispose()
     End Sub
