@@ -395,8 +395,9 @@ Friend Class frmPrint
 		'
 		myrndr = New clsTextRendererMultiLine(mysngXPix, mysngYPix)
 		' Positions below are device units. Mono's printer graphics draws in points, whatever its
-		' PageUnit says, so this maps them onto the page there; TextRenderer on Windows ignores it.
-		e.Graphics.ScaleTransform(72 / e.Graphics.DpiX, 72 / e.Graphics.DpiY)
+		' PageUnit says, and keeps its transform from page to page, so this sets the scale that maps
+		' them onto the page there; TextRenderer on Windows ignores it.
+		e.Graphics.Transform = New System.Drawing.Drawing2D.Matrix(72 / e.Graphics.DpiX, 0, 0, 72 / e.Graphics.DpiY, 0, 0)
 		'
 		myrndr.fntText = NewSecureFont("Courier New", 10, FontStyle.Regular, GraphicsUnit.Point, 0)
 		Dim myintBodyWidth As Integer
