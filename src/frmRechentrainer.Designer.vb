@@ -80,7 +80,7 @@ Partial Class frmRechentrainer
 		'
 		'pnlDialog
 		'
-		Me.pnlDialog.Size = New System.Drawing.Size(400, 160)
+		Me.pnlDialog.Size = New System.Drawing.Size(400, 188)
 		Me.pnlDialog.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
 		Me.pnlDialog.Name = "pnlDialog"
 		Me.pnlDialog.TabIndex = 4
@@ -91,8 +91,8 @@ Partial Class frmRechentrainer
 		'
 		'lblQuestion
 		'
-		Me.lblQuestion.Location = New System.Drawing.Point(8, 24)
-		Me.lblQuestion.Size = New System.Drawing.Size(248, 40)
+		Me.lblQuestion.Location = New System.Drawing.Point(8, 8)
+		Me.lblQuestion.Size = New System.Drawing.Size(248, 128)
 		Me.lblQuestion.Font = New System.Drawing.Font("Arial", 20.25!, System.Drawing.FontStyle.Bold)
 		Me.lblQuestion.TextAlign = System.Drawing.ContentAlignment.MiddleRight
 		Me.lblQuestion.Name = "lblQuestion"
@@ -100,7 +100,7 @@ Partial Class frmRechentrainer
 		'
 		'txtAnswer
 		'
-		Me.txtAnswer.Location = New System.Drawing.Point(264, 26)
+		Me.txtAnswer.Location = New System.Drawing.Point(264, 53)
 		Me.txtAnswer.Size = New System.Drawing.Size(120, 38)
 		Me.txtAnswer.Font = New System.Drawing.Font("Arial", 20.25!, System.Drawing.FontStyle.Bold)
 		Me.txtAnswer.Name = "txtAnswer"
@@ -108,7 +108,7 @@ Partial Class frmRechentrainer
 		'
 		'cmdCheck
 		'
-		Me.cmdCheck.Location = New System.Drawing.Point(264, 72)
+		Me.cmdCheck.Location = New System.Drawing.Point(264, 99)
 		Me.cmdCheck.Size = New System.Drawing.Size(120, 28)
 		Me.cmdCheck.Text = "&Prüfen"
 		Me.cmdCheck.Name = "cmdCheck"
@@ -116,7 +116,7 @@ Partial Class frmRechentrainer
 		'
 		'lblFeedback
 		'
-		Me.lblFeedback.Location = New System.Drawing.Point(8, 108)
+		Me.lblFeedback.Location = New System.Drawing.Point(8, 140)
 		Me.lblFeedback.Size = New System.Drawing.Size(384, 40)
 		Me.lblFeedback.Font = New System.Drawing.Font("Arial", 11.25!, System.Drawing.FontStyle.Bold)
 		Me.lblFeedback.TextAlign = System.Drawing.ContentAlignment.MiddleCenter

@@ -85,7 +85,10 @@ Friend Class frmRechentrainer
 	Private Sub cmdCheck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
 				Handles cmdCheck.Click
 		'
-		If Trim(txtAnswer.Text) = "" Then Exit Sub
+		If Trim(txtAnswer.Text) = "" Then
+			txtAnswer.Focus()
+			Exit Sub
+		End If
 		'
 		If mTask.AddAttempt(txtAnswer.Text) Then
 			lblFeedback.Text = "Richtig!"

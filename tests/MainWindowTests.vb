@@ -24,8 +24,14 @@ Public Class MainWindowTests
         Assert.Equal("Rechentrainer - Mia", frm.Text)
         Assert.Equal("1 + 1 = ", frm.lblQuestion.Text)
         Assert.Equal("---", frm.lblMisQuot.Text)
+        ' The longest questions wrap onto lines that the label has room for.
+        Assert.InRange(TextRenderer.MeasureText("-12345,6 - (-23456,7) - (-34567,8) - (-45678,9) = ", frm.lblQuestion.Font,
+                                                New Size(frm.lblQuestion.Width, 0), TextFormatFlags.WordBreak).Height, 1, frm.lblQuestion.Height)
+        ' An empty answer is ignored and the typing goes on in the answer box.
+        frm.cmdCheck.Focus()
         frm.cmdCheck.PerformClick()
         Assert.Equal("", frm.lblFeedback.Text)
+        Assert.True(frm.txtAnswer.Focused)
         frm.txtAnswer.Text = "3"
         frm.cmdCheck.PerformClick()
         Assert.Equal("0", frm.lblNTask.Text)
