@@ -173,6 +173,8 @@ Friend Class clsTask
 		
 		If Not blnOK Then
 			MsgBox("Konnte keine Aufgabe erstellen")
+			' The task keeps no operands, so Question, Report and Save find none to read.
+			mintNArg = 0
 			Exit Sub
 		End If
 		

@@ -105,11 +105,11 @@ Friend Class clsTextRenderer
             Else
                 msizWithSpace = TextRenderer.MeasureText(mstrText, mfntNormal)
             End If
-            ' Empty text reports zero width but keeps the line height, so an empty line still
-            ' takes vertical space.
+            ' Empty text measures as zero size, so it gets zero width and the font's line height;
+            ' an empty line still takes vertical space.
             If String.IsNullOrEmpty(mstrText) Then
                 msizReal.Width = 0
-                msizReal.Height = msizWithSpace.Height
+                msizReal.Height = FontHeight()
             Else
                 ' The pad is taken off the reported width, clamped at zero.
                 msizReal.Width = MaxInt(msizWithSpace.Width - mintSpaceTotal, 0)

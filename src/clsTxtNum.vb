@@ -126,8 +126,8 @@ Friend Class clsTxtNum
                 End Select
             Case 2
                 Select Case e.KeyCode
-                    Case Keys.End : sngNewValue = msngMinValue
-                    Case Keys.Home : sngNewValue = msngMaxValue
+                    Case Keys.End : sngNewValue = msngMaxValue
+                    Case Keys.Home : sngNewValue = msngMinValue
                 End Select
         End Select
 

@@ -142,8 +142,7 @@ Module modCommonControl
         Dim sngMapRatio As Single
         Dim sngPictRatio As Single
         GetBorder(vstrControlBorders, intLeft_Px, intTop_Px, intWide_Px, intHigh_Px)
-        ' A zero picture size uses the stored bounds as they are. When both ratios are equal,
-        ' neither branch below runs and the control keeps its current bounds.
+        ' A zero picture size uses the stored bounds as they are, and so do equal ratios.
         If vintWide = 0 Or vintHigh = 0 Then
             vctrControl.SetBounds(intLeft_Px, intTop_Px, intWide_Px, intHigh_Px)
         Else
@@ -156,7 +155,7 @@ Module modCommonControl
                 intHigh_Px_New = CInt(intWide_Px * vintHigh / vintWide)
                 vctrControl.SetBounds(intLeft_Px, intTop_Px + (intHigh_Px - intHigh_Px_New) \ 2, intWide_Px, intHigh_Px_New)
             End If
-            If sngPictRatio > sngMapRatio Then
+            If sngPictRatio >= sngMapRatio Then
                 intWide_Px_New = CInt(intHigh_Px * vintWide / vintHigh)
                 vctrControl.SetBounds(intLeft_Px + (intWide_Px - intWide_Px_New) \ 2, intTop_Px, intWide_Px_New, intHigh_Px)
             End If

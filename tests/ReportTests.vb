@@ -94,6 +94,11 @@ Public Class ReportTests
         user.Flush()
         InReportDialog(user, actPrint)
         Assert.InRange(ppc.GetPreviewPageInfo().Length, 2, 4)
+
+        ' An empty line is as high as a line of text.
+        Dim rndr As New clsTextRendererMultiLine(6, 6)
+        Dim intHeight As Integer = rndr.RealHeightSingleLine("", New Font("Courier New", 10), 4000)
+        Assert.Equal(rndr.FontHeight, intHeight)
         user.Dispose()
     End Sub
 

@@ -47,9 +47,13 @@ Public Class SettingsDialogTests
         frm.mTxtArgRangeAddMax.Validating(frm.txtArgRangeAddMax, New System.ComponentModel.CancelEventArgs)
         frm.txtResultRangeMax.Text = "250"
         frm.mTxtResultRangeMax.KeyDown(frm.txtResultRangeMax, New KeyEventArgs(Keys.PageUp))
+        frm.mTxtArgCountMin.KeyDown(frm.txtArgCountMin, New KeyEventArgs(Keys.Control Or Keys.End))
+        frm.mTxtArgRangeAddMin.KeyDown(frm.txtArgRangeAddMin, New KeyEventArgs(Keys.Control Or Keys.Home))
         frm.OptionsGet()
         With gUser.Settings.mDifficulty
+            Assert.Equal(4, .mintArgCountMin)
             Assert.Equal(4, .mintArgCountMax)
+            Assert.Equal(0, .mintArgRangeAddMin)
             Assert.Equal(20, .mintArgRangeMultMax)
             Assert.Equal(260, .mintResultRangeMax)
             Assert.Equal(-1, .PrefDifficulty)

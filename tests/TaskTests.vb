@@ -30,6 +30,20 @@ Public Class TaskTests
             Assert.Equal(Math.Round(task.Result), task.Result)
             Assert.InRange(Math.Abs(task.Result), 0, 300)
         Next
+
+        ' No sum of two numbers from 50 fits a result of at most 20: the task says so and has no
+        ' operands. The timer answers its message box.
+        setOnly.mblnDivision = False
+        setOnly.mblnAddition = True
+        setOnly.mblnNegativeNumbers = False
+        setOnly.mDifficulty.mintArgRangeAddMin = 50
+        setOnly.mDifficulty.mintResultRangeMax = 20
+        Dim tmrClose As New Timer With {.Interval = 300, .Enabled = True}
+        AddHandler tmrClose.Tick, Sub() Application.OpenForms(Application.OpenForms.Count - 1).Close()
+        Dim taskNone As New clsTask(setOnly)
+        tmrClose.Dispose()
+        Assert.Equal("", taskNone.Question)
+        Assert.Equal("[0,0 Sek.]    = 0", taskNone.Report(False))
     End Sub
 
     <Fact>
