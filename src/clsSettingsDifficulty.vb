@@ -289,8 +289,7 @@ Friend Class clsSettingsDifficulty
 		For intPrefDifficulty = 0 To mintN_PREF
 			cbo.Items.Add(NameOfPrefDifficulty(intPrefDifficulty))
 		Next intPrefDifficulty
-		' Index 2 is the same preset as mintPREF_DIFFICULTY, so the two must stay in step.
-		cbo.SelectedIndex = 2
+		cbo.SelectedIndex = mintPREF_DIFFICULTY
 		
 	End Sub
 	
