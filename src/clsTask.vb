@@ -45,8 +45,8 @@ Friend Class clsTask
 		Dim dblArg() As Double
 		Dim dblResult As Double
 		Dim dblHelp As Double
-		Dim intArgRangeNeg As Integer
 		Dim intArgRangeMin As Integer
+		Dim intArgRangeMultMin As Integer
 		Dim intArgRangeMax As Integer
 		Dim intArgRangeMultMax As Integer
 		Dim intArg As Integer
@@ -64,9 +64,9 @@ Friend Class clsTask
 		mdtmStart = Now
 		
 		With vSettings
-			intArgRangeNeg = .mDifficulty.mintArgRangeAddMin
+			intArgRangeMin = .mDifficulty.mintArgRangeAddMin
 			intArgRangeMax = .mDifficulty.mintArgRangeAddMax
-			intArgRangeMin = .mDifficulty.mintArgRangeMultMin
+			intArgRangeMultMin = .mDifficulty.mintArgRangeMultMin
 			intArgRangeMultMax = .mDifficulty.mintArgRangeMultMax
 			
 			' Draws operation types until it finds an enabled one. At least one of the four must
@@ -99,11 +99,11 @@ Friend Class clsTask
 			' Raising the lower bounds to at least 1 keeps zero out of a division task, since its
 			' operands become divisors.
 			If meintType = menuType.Division Then
-				intArgRangeNeg = MaxInt(intArgRangeNeg, 1)
 				intArgRangeMin = MaxInt(intArgRangeMin, 1)
+				intArgRangeMultMin = MaxInt(intArgRangeMultMin, 1)
 			End If
 			
-			mintNArg = CInt(.mDifficulty.mintArgCountMin + RndInt(0, .mDifficulty.mintArgCountMax - .mDifficulty.mintArgCountMin))
+			mintNArg = .mDifficulty.mintArgCountMin + RndInt(0, .mDifficulty.mintArgCountMax - .mDifficulty.mintArgCountMin)
 			ReDim dblArg(mintNArg)
 			
 		End With
@@ -128,7 +128,7 @@ Friend Class clsTask
 						dblFact = 1 / mintNArg
 				End Select
 				intArgRangeMax = MinInt(intArgRangeMultMax, CInt(intBase * (vSettings.mDifficulty.mintResultRangeMax ^ dblFact)))
-				intArgRangeNeg = MinInt(intArgRangeMin, intArgRangeMultMax)
+				intArgRangeMin = MinInt(intArgRangeMultMin, intArgRangeMultMax)
 		End Select
 		
 		' Up to 100 full passes, each allowing up to 100 draws per operand. The running sum or
@@ -137,7 +137,7 @@ Friend Class clsTask
 		For intAttemptOverall = 1 To 100
 			
 			intArg = 1
-			dblArg(intArg) = GetArg(intArgRangeNeg, intArgRangeMax, vSettings.mblnNegativeNumbers)
+			dblArg(intArg) = GetArg(intArgRangeMin, intArgRangeMax, vSettings.mblnNegativeNumbers)
 			dblHelp = dblArg(intArg)
 			
 			Do
@@ -145,7 +145,7 @@ Friend Class clsTask
 				blnOK = False
 				
 				For intAttempt = 1 To 100
-					dblArg(intArg) = GetArg(intArgRangeNeg, intArgRangeMax, vSettings.mblnNegativeNumbers)
+					dblArg(intArg) = GetArg(intArgRangeMin, intArgRangeMax, vSettings.mblnNegativeNumbers)
 					
 					Select Case meintType
 						Case menuType.Addition, menuType.Subtraction
@@ -208,7 +208,7 @@ Friend Class clsTask
 					Next intArg
 				Case menuType.Division
 					If Rnd() < 0.67 Then
-						intArg = CInt(1 + RndInt(0, mintNArg - 1))
+						intArg = 1 + RndInt(0, mintNArg - 1)
 						dblArg(intArg) /= 10
 						dblHelp /= 10
 					End If
@@ -265,7 +265,7 @@ Friend Class clsTask
 					ByVal vblnNegativeNumbers As Boolean) As Double
 		Dim dblArg As Double
 		
-		dblArg = CInt(vintNumRangeArgsMin + RndInt(0, vintNumRangeArgsMax - vintNumRangeArgsMin))
+		dblArg = vintNumRangeArgsMin + RndInt(0, vintNumRangeArgsMax - vintNumRangeArgsMin)
 		
 		If vblnNegativeNumbers Then
 			If Rnd() < 0.5 Then dblArg = -dblArg
@@ -358,7 +358,7 @@ Friend Class clsTask
 	Private Function AttemptIsRight(ByVal vintAttempt As Integer) As Boolean
 		Dim sngAnswer As Single
 		
-		sngAnswer = CultSng(mstrAttempt(mintNAttempt), CSng(-1000000.0#))
+		sngAnswer = CultSng(mstrAttempt(vintAttempt), -1000000.0!)
 		
 		Return sngAnswer = CSng(mdblResult)
 	End Function
