@@ -122,14 +122,14 @@ Friend Class clsUser
     ''' Errors end in a message box and are not rethrown.
     ''' </summary>
     Friend Sub Save(ByVal frm As frmRechentrainer)
-        Dim fstLog As FileStream = Nothing
+        Dim fst As FileStream = Nothing
         Dim strPathFile As String
         Dim swr As StreamWriter = Nothing
         Try
             strPathFile = SettingsPathFile()
             CreateDirTree(strPathFile, True)
-            fstLog = New FileStream(strPathFile, FileMode.Create, FileAccess.Write, FileShare.None)
-            swr = New StreamWriter(fstLog, System.Text.Encoding.UTF8)
+            fst = New FileStream(strPathFile, FileMode.Create, FileAccess.Write, FileShare.None)
+            swr = New StreamWriter(fst, System.Text.Encoding.UTF8)
             swr.WriteLine(DataStr(10000))
             swr.WriteLine(DataStr(10003)) 'File version
             swr.WriteLine(IOTextVT3(mstrName))
@@ -141,7 +141,7 @@ Friend Class clsUser
         Catch ex As Exception
             MsgBox("Fehler in .SaveSettings!")
         Finally
-            SecureClose(swr, fstLog)
+            SecureClose(swr, fst)
         End Try
     End Sub
 
@@ -150,8 +150,8 @@ Friend Class clsUser
     ''' Returns -1 when there is no file or reading fails, and 0 otherwise.
     ''' </summary>
     Friend Function Load(ByVal frm As frmRechentrainer) As Integer
-        Dim fstLog As FileStream = Nothing
-        Dim swr As StreamReader = Nothing
+        Dim fst As FileStream = Nothing
+        Dim srd As StreamReader = Nothing
         Dim strPathFile As String
         strPathFile = SettingsPathFile()
         If Not FileExists(strPathFile) Then
@@ -160,31 +160,31 @@ Friend Class clsUser
         Try
             Dim intFileVersion As Integer
             Dim intTest As Integer
-            fstLog = New FileStream(strPathFile, FileMode.Open, FileAccess.Read, FileShare.Read)
-            swr = New StreamReader(fstLog, System.Text.Encoding.UTF8)
-            intTest = DataInt(swr.ReadLine, 0)
-            intFileVersion = DataInt(swr.ReadLine, 0)
+            fst = New FileStream(strPathFile, FileMode.Open, FileAccess.Read, FileShare.Read)
+            srd = New StreamReader(fst, System.Text.Encoding.UTF8)
+            intTest = DataInt(srd.ReadLine, 0)
+            intFileVersion = DataInt(srd.ReadLine, 0)
             ' Only the first line is checked, and 10000 is what Save writes there. A larger value
-            ' resets the user, and Exit Function then returns the default 0.
+            ' resets the user, who then counts as loaded.
             If 10003 < intTest Then
                 Clear()
-                Exit Function
+                Return 0
             End If
-            mstrName = IOTextVT3Restore(swr.ReadLine)
+            mstrName = IOTextVT3Restore(srd.ReadLine)
             ' A missing or unreadable number reads as 0, which FromBinary turns into 1 January of
             ' year 1.
-            mdtmCreated = Date.FromBinary(DataLng(swr.ReadLine, 0))
-            mdtmReportFrom = Date.FromBinary(DataLng(swr.ReadLine, 0))
-            mdtmReportTo = Date.FromBinary(DataLng(swr.ReadLine, 0))
+            mdtmCreated = Date.FromBinary(DataLng(srd.ReadLine, 0))
+            mdtmReportFrom = Date.FromBinary(DataLng(srd.ReadLine, 0))
+            mdtmReportTo = Date.FromBinary(DataLng(srd.ReadLine, 0))
             mSettings = New clsSettings()
             mSettings.SetPrefs()
-            mSettings.Load(swr)
+            mSettings.Load(srd)
             Return 0
         Catch ex As Exception
             MsgBox("Fehler in .LoadSettings")
             Return -1
         Finally
-            SecureClose(swr, fstLog)
+            SecureClose(srd, fst)
         End Try
     End Function
 
