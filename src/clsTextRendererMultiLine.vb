@@ -92,10 +92,9 @@ Friend Class clsTextRendererMultiLine
             Dim intOffsetActLine As Integer
             Dim intPositionActLine As Integer
             Dim intPositionLastOKSpace As Integer
-            Dim intOKLineWidth As Integer
-            Dim intAllowedLineWidth As Integer
+            Dim intMidpointWidth As Integer
+            Dim intTooWideCharCount As Integer
             Dim midpoint As Integer
-            Dim prevpoint As Integer
             Dim maxpoint As Integer
             Dim sizRealActLine As System.Drawing.Size
             Dim intLineHeight As Integer
@@ -157,27 +156,27 @@ Friend Class clsTextRendererMultiLine
                 ' Search character position where text exceeds actual line width 
                 maxpoint = 0
                 ' This is a bisection on the number of characters. maxpoint always fits, and
-                ' intAllowedLineWidth never does, because the whole rest was just found too wide.
+                ' intTooWideCharCount never does, because the whole rest was just found too wide.
                 ' Example: with 20 characters left it tries 10, then 15 or 5, and ends when the
                 ' bounds are one apart.
-                intAllowedLineWidth = mstrText.Length - intPositionPrevChar + 1
+                intTooWideCharCount = mstrText.Length - intPositionPrevChar + 1
                 ' Bisection for the maximum position of text which fits into actual line 
                 Do
-                    midpoint = (maxpoint + intAllowedLineWidth) \ 2
-                    intOKLineWidth = mTextRenderer.Width(Mid(mstrText, intPositionPrevChar, midpoint))
+                    midpoint = (maxpoint + intTooWideCharCount) \ 2
+                    intMidpointWidth = mTextRenderer.Width(Mid(mstrText, intPositionPrevChar, midpoint))
                     Select Case intWidthMax - intOffsetActLine
-                        Case Is < intOKLineWidth
-                            intAllowedLineWidth = midpoint
-                        Case Is > intOKLineWidth
+                        Case Is < intMidpointWidth
+                            intTooWideCharCount = midpoint
+                        Case Is > intMidpointWidth
                             maxpoint = midpoint
                         Case Else
                             maxpoint = midpoint
                             ' An exact match of the available width is taken at once. Setting the
                             ' upper bound to maxpoint + 1 leaves the bounds in their final state.
-                            intAllowedLineWidth = maxpoint + 1
+                            intTooWideCharCount = maxpoint + 1
                             Exit Do
                     End Select
-                Loop While (maxpoint + 1) < intAllowedLineWidth
+                Loop While (maxpoint + 1) < intTooWideCharCount
 
                 ' This is the position of the first character that did not fit. It stays the break
                 ' point if no space or hyphen is found.
