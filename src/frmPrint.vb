@@ -107,13 +107,13 @@ Friend Class frmPrint
 		Dim myfilResult As FileStream
 		' Pass 1 only feeds mystat; pass 2 writes the header with those totals and then the task
 		' lines, which is why the file is read twice.
-		Dim myintRunDate As Integer
-		Dim myintMistakeRadius As Integer
-		Dim myintMistakeNumberFrom As Integer
-		Dim mylngLineNumber As Integer
-		Dim mylngSummaryLineNumber As Integer
-		Dim mysetNew As clsSettings
-		Dim mytaskNew As clsTask
+		Dim myintPass As Integer
+		Dim myintGroupTaskCount As Integer
+		Dim myintLastLineNumber As Integer
+		Dim myintLineNumber As Integer
+		Dim myintSummaryLineNumber As Integer
+		Dim mysetPrev As clsSettings
+		Dim mytaskPrev As clsTask
 		Dim mysetLoad As clsSettings
 		Dim mystat As New clsStat
 		Dim mytaskLoad As clsTask
@@ -132,19 +132,19 @@ Friend Class frmPrint
 							FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
 		mysrResult = New StreamReader(myfilResult, System.Text.Encoding.UTF8)
 		'
-		For myintRunDate = 1 To 2
+		For myintPass = 1 To 2
 			'
 			myfilResult.Position = 0
 			'
 			mysetLoad = Nothing
-			mysetNew = Nothing
+			mysetPrev = Nothing
 			mytaskLoad = Nothing
-			mytaskNew = Nothing
+			mytaskPrev = Nothing
 			'
-			mylngLineNumber = 0
-			mylngSummaryLineNumber = 0
+			myintLineNumber = 0
+			myintSummaryLineNumber = 0
 			'
-			If myintRunDate = 2 Then
+			If myintPass = 2 Then
 				If mdtmReportBegin = mdtmReportEnd Then
 					mystrReportBegin = "Rechentraining am " & CultStr(mdtmReportBegin)
 				Else
@@ -173,7 +173,7 @@ Friend Class frmPrint
 				mysbReport.Append(mstrCR1)
 				' The number of matching tasks is also the line number of the last one, where
 				' summary mode closes the final group.
-				myintMistakeNumberFrom = mystat.TaskCount
+				myintLastLineNumber = mystat.TaskCount
 			End If
 			'
 			Do Until mysrResult.EndOfStream
@@ -185,23 +185,23 @@ Friend Class frmPrint
 					If mytaskLoad.MatchesTimeSpan(mdtmReportBegin, mydtmTimestampNewDay) _
 								Then
 						'
-						If myintRunDate = 1 Then
+						If myintPass = 1 Then
 							'
 							mystat.AddTask(mytaskLoad)
 							'
 						Else
 							'
-							mylngLineNumber += 1
+							myintLineNumber += 1
 							'
 							myblnSettingsChanged = False
 							If Not mysetLoad Is Nothing Then
-								If mysetNew Is Nothing Then
+								If mysetPrev Is Nothing Then
 									' The first settings block met in pass 2 always counts as a
 									' change.
 									myblnSettingsChanged = True
-									mysetNew = mysetLoad
+									mysetPrev = mysetLoad
 								Else
-									If Not mysetNew.IsSimilarTo(mysetLoad) Then
+									If Not mysetPrev.IsSimilarTo(mysetLoad) Then
 										myblnSettingsChanged = True
 									End If
 								End If
@@ -211,8 +211,8 @@ Friend Class frmPrint
 							If Not mytaskLoad Is Nothing Then
 								' A new heading is written when the calendar day of the start date
 								' differs, not on every new start time.
-								If mytaskNew Is Nothing _
-											OrElse mytaskNew.StartDate.Date <> mytaskLoad.StartDate.Date _
+								If mytaskPrev Is Nothing _
+											OrElse mytaskPrev.StartDate.Date <> mytaskLoad.StartDate.Date _
 											Then
 									myblnTaskListChanged = True
 								End If
@@ -220,43 +220,43 @@ Friend Class frmPrint
 							'
 							If vblnOnlySummary Then
 								Dim myblnWithSumLine As Boolean
-								Dim myintMistakeNumberTo As Integer
+								Dim myintGroupEndLine As Integer
 								'
-								Select Case mylngLineNumber
+								Select Case myintLineNumber
 								' Checked before Case 1, so with a single matching task that one
 								' line still gets its sum line. Here the current task is counted
 								' in the group, unless it starts a new one: then the group before
 								' it, if any, is closed, and the task gets its own sum line below.
-								Case myintMistakeNumberFrom
-									myintMistakeNumberTo = mylngLineNumber
-									If myblnSettingsChanged Or myblnTaskListChanged Then myintMistakeNumberTo -= 1
-									myblnWithSumLine = (myintMistakeNumberTo > mylngSummaryLineNumber)
+								Case myintLastLineNumber
+									myintGroupEndLine = myintLineNumber
+									If myblnSettingsChanged Or myblnTaskListChanged Then myintGroupEndLine -= 1
+									myblnWithSumLine = (myintGroupEndLine > myintSummaryLineNumber)
 								Case 1
 									myblnWithSumLine = False
-									myintMistakeNumberTo = 0
+									myintGroupEndLine = 0
 								Case Else
 									myblnWithSumLine = (myblnSettingsChanged Or myblnTaskListChanged)
 									' The current task starts a new group when something changed,
 									' so the group being closed ends at the line before.
-									myintMistakeNumberTo = mylngLineNumber - 1
+									myintGroupEndLine = myintLineNumber - 1
 								End Select
 								If myblnWithSumLine Then
-									myintMistakeRadius = myintMistakeNumberTo - mylngSummaryLineNumber
-									If myintMistakeRadius = 1 Then
+									myintGroupTaskCount = myintGroupEndLine - myintSummaryLineNumber
+									If myintGroupTaskCount = 1 Then
 										mysbReport.Append(CultStr(1) & " Aufgabe mit " _
-														& mysetNew.ToText & mstrCR1)
+														& mysetPrev.ToText & mstrCR1)
 									Else
-										mysbReport.Append(CultStr(myintMistakeRadius) & " Aufgaben mit " _
-														& mysetNew.ToText & mstrCR1)
+										mysbReport.Append(CultStr(myintGroupTaskCount) & " Aufgaben mit " _
+														& mysetPrev.ToText & mstrCR1)
 									End If
-									mylngSummaryLineNumber = myintMistakeNumberTo
+									myintSummaryLineNumber = myintGroupEndLine
 								End If
 								'
 								If myblnTaskListChanged Then
 									mysbReport.Append(mstrCR1)
 									mysbReport.Append(CultStr(mytaskLoad.StartDate, True, True) & mstrCR1)
 								End If
-								If mylngLineNumber = myintMistakeNumberFrom And mylngSummaryLineNumber < mylngLineNumber Then
+								If myintLineNumber = myintLastLineNumber And myintSummaryLineNumber < myintLineNumber Then
 									mysbReport.Append(CultStr(1) & " Aufgabe mit " & mysetLoad.ToText & mstrCR1)
 								End If
 							Else
@@ -282,8 +282,8 @@ Friend Class frmPrint
 								mysbReport.Append(mytaskLoad(True) & mstrCR1)
 							End If
 							'
-							mysetNew = mysetLoad
-							mytaskNew = mytaskLoad
+							mysetPrev = mysetLoad
+							mytaskPrev = mytaskLoad
 							'
 						End If
 						'
@@ -384,10 +384,10 @@ Friend Class frmPrint
 		'
 		Dim myintLeftMargin As Integer
 		Dim myintTopMargin As Integer
-		Dim myintMaxWidth As Integer
-		Dim myintMaxHeight As Integer
-		Dim myintPageNumber As Integer
-		Dim myrndr As New clsTextRendererMultiLine(1, 1)
+		Dim myintBodyLeft As Integer
+		Dim myintBodyTop As Integer
+		Dim myintPageLineCount As Integer
+		Dim myrndr As clsTextRendererMultiLine
 		' Page coordinates are in hundredths of an inch; at 600 dpi this factor is 6 device units
 		' per unit.
 		Dim mysngXPix As Single = e.Graphics.DpiX / 100
@@ -400,33 +400,26 @@ Friend Class frmPrint
 		e.Graphics.Transform = New System.Drawing.Drawing2D.Matrix(72 / e.Graphics.DpiX, 0, 0, 72 / e.Graphics.DpiY, 0, 0)
 		'
 		myrndr.fntText = NewSecureFont("Courier New", 10, FontStyle.Regular, GraphicsUnit.Point, 0)
-		Dim myintBodyWidth As Integer
-		Dim myintBodyHeight As Integer
-		'
-		Dim mysngPrintWidth As Single = e.PageSettings.PrintableArea.Width
-		Dim mysngPrintHeight As Single = e.PageSettings.PrintableArea.Height
-		'
-		If e.PageSettings.Landscape Then
-			SwapSng(mysngPrintWidth, mysngPrintHeight)
-		End If
+		Dim myintBodyRight As Integer
+		Dim myintBodyBottom As Integer
 		'
 		myintLeftMargin = CInt(Pix(0) * mysngXPix)
-		myintTopMargin = CInt(Pix(0) * mysngXPix)
-		myintMaxWidth = CInt(CinOfCm(3) * mysngXPix) - Pix(1) - myintLeftMargin
-		myintBodyWidth = CInt((e.PageBounds.Width - CinOfCm(2)) * mysngXPix) - Pix(1) - myintLeftMargin
-		myintMaxHeight = CInt(CinOfCm(2) * mysngYPix) - Pix(1) - myintTopMargin
-		myintBodyHeight = CInt((e.PageBounds.Height - CinOfCm(2)) * mysngYPix) - Pix(1) - myintTopMargin
+		myintTopMargin = CInt(Pix(0) * mysngYPix)
+		myintBodyLeft = CInt(CinOfCm(3) * mysngXPix) - Pix(1) - myintLeftMargin
+		myintBodyRight = CInt((e.PageBounds.Width - CinOfCm(2)) * mysngXPix) - Pix(1) - myintLeftMargin
+		myintBodyTop = CInt(CinOfCm(2) * mysngYPix) - Pix(1) - myintTopMargin
+		myintBodyBottom = CInt((e.PageBounds.Height - CinOfCm(2)) * mysngYPix) - Pix(1) - myintTopMargin
 		'
-		Dim myintWidthMax As Integer = myintBodyWidth - myintMaxWidth
+		Dim myintWidthMax As Integer = myintBodyRight - myintBodyLeft
 		'
 		Dim myintX As Integer
 		Dim myintY As Integer
 		Dim mystrLine As String
 		Dim myintCR As Integer
 		'
-		myintPageNumber = 0
-		myintX = myintMaxWidth
-		myintY = myintMaxHeight
+		myintPageLineCount = 0
+		myintX = myintBodyLeft
+		myintY = myintBodyTop
 		Do
 			'
 			myintCR = InStr(mintPrintPos, mstrPrintReport, mstrCR1, CompareMethod.Binary)
@@ -441,22 +434,22 @@ Friend Class frmPrint
 				myintY += myrndr.FontHeight()
 				' Skips the CR and LF after the line.
 				mintPrintPos = myintCR + mstrCR1.Length
-				myintPageNumber += 1
+				myintPageLineCount += 1
 			Else
 				myrndr.intWidthMax = myintWidthMax
 				myrndr.strText = mystrLine
-				' myintPageNumber counts lines handled on this page; the first line is drawn even
-				' if it overflows, so every page makes progress.
-				If myintPageNumber <> 0 Then
-					If myintY + myrndr.RealYMaxExtent(Integer.MinValue, Integer.MinValue) > myintBodyHeight Then
+				' The first line of a page is drawn even if it overflows, so every page makes
+				' progress.
+				If myintPageLineCount <> 0 Then
+					If myintY + myrndr.RealYMaxExtent() > myintBodyBottom Then
 						' mintPrintPos still points at this line, so the next page starts with it.
 						Exit Do
 					End If
 				End If
 				myrndr.DrawText(e.Graphics, myintX, myintY, Color.Black)
-				myintY = myintY + myrndr.RealYMaxExtent(Integer.MinValue, Integer.MinValue)
+				myintY = myintY + myrndr.RealYMaxExtent()
 				mintPrintPos = myintCR + mstrCR1.Length
-				myintPageNumber += 1
+				myintPageLineCount += 1
 			End If
 			'
 		Loop While mintPrintPos <= mstrPrintReport.Length

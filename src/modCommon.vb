@@ -185,12 +185,6 @@ Module modCommon
         rint2 = intHelp
     End Sub
 
-    Friend Sub SwapSng(ByRef rsng1 As Single, ByRef rsng2 As Single)
-        Dim sngHelp As Single = rsng1
-        rsng1 = rsng2
-        rsng2 = sngHelp
-    End Sub
-
     Friend Function IIfStr(vblnCondition As Boolean, vstrTrue As String, vstrFalse As String) As String
         If vblnCondition Then IIfStr = vstrTrue Else IIfStr = vstrFalse
     End Function
